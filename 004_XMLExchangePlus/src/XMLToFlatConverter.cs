@@ -146,7 +146,7 @@ namespace XMLExchangePlus
                 RecordType = reader.GetAttribute("recordType");
                 while (reader.Read() && reader.Name != "Patient")
                 {
-                    if (reader.Name == "Item")
+                    if (reader.Name == "Item" && reader.NodeType == XmlNodeType.Element)
                     {
                         reader.MoveToAttribute("naaccrId");
                         string ItemId = reader.Value;
@@ -157,6 +157,10 @@ namespace XMLExchangePlus
                             NAACCRItem item = _dictionaryItems[ItemId];
                             item.value = ItemValue;
                             DocumentDataElements.Add(item);
+                        }
+                        else if (!m_lstMissingDictionaryItems.Contains(ItemId))
+                        {
+                            m_lstMissingDictionaryItems.Add(ItemId);
                         }
                     }
                 }
@@ -186,6 +190,10 @@ namespace XMLExchangePlus
                             item.value = ItemValue;
                             PatientDataElements.Add(item);
                         }
+                        else if (!m_lstMissingDictionaryItems.Contains(ItemId))
+                        {
+                            m_lstMissingDictionaryItems.Add(ItemId);
+                        }
                     }
                 }
             }
@@ -209,6 +217,10 @@ namespace XMLExchangePlus
                             NAACCRItem item = _dictionaryItems[ItemId];
                             item.value = ItemValue;
                             TumorDataElements.Add(item);
+                        }
+                        else if (!m_lstMissingDictionaryItems.Contains(ItemId))
+                        {
+                            m_lstMissingDictionaryItems.Add(ItemId);
                         }
                     }
                 }
