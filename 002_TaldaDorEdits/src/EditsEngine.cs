@@ -187,6 +187,7 @@ namespace TaldaDor.Edits
             columns = new List<TableColumn>();
             ptr = Marshal.GetFunctionPointerForDelegate(cb);
             APIWrapper.Edit_GetTableStructure(MetafileIndex, TableName, System.IntPtr.Zero, ptr);
+            GC.KeepAlive(cb);
             return structure.Columns = columns;
 
         }
@@ -197,6 +198,7 @@ namespace TaldaDor.Edits
             IntPtr ptr = IntPtr.Zero;
             ptr = Marshal.GetFunctionPointerForDelegate(cb);
             APIWrapper.Edit_GetTableNames(MetafileIndex, IntPtr.Zero, ptr);
+            GC.KeepAlive(cb);
             return tables;
 
         }
@@ -245,6 +247,7 @@ namespace TaldaDor.Edits
             }
 
             APIWrapper.Edit_CloseCursor(MetafileIndex, "mycursor");
+            GC.KeepAlive(cb);
 
             return currenttable;
         }
@@ -271,6 +274,8 @@ namespace TaldaDor.Edits
                 currenttable.Rows.Add(currentrow);
 
             }
+            GC.KeepAlive(cb);
+            GC.KeepAlive(cb2);
             return currenttable;
 
         }
@@ -413,6 +418,7 @@ namespace TaldaDor.Edits
             {
                 throw new Exception(Common.GetEngineErrors(MetafileIndex));
             }
+            GC.KeepAlive(cb);
 
             return EditErrors;
 
@@ -433,6 +439,7 @@ namespace TaldaDor.Edits
             APIWrapper.Edit_GetEditDetails(MetafileIndex, edit_tag, ptr2object, ptr);
             err.ErrorFields = ErrorFields;
             EditErrors.Add(err);
+            GC.KeepAlive(cb);
 
         }
 
@@ -510,6 +517,10 @@ namespace TaldaDor.Edits
                 if (errs != "")
                     throw new Exception("Error running RunSingleFieldEdit: " + errs);
             }
+            GC.KeepAlive(DebugFunction);
+            GC.KeepAlive(DebugVarsFunction);
+            GC.KeepAlive(DebugFieldsFunction);
+            GC.KeepAlive(cb);
 
             return EditErrors;
         }

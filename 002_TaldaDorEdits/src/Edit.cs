@@ -1,0 +1,9 @@
+namespace TaldaDor.Edits
+{
+    /// <summary>
+    /// An edit of an edit set.
+    /// </summary>
+    public class Edit
+    {
+    }
+}
