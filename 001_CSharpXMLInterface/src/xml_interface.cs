@@ -148,8 +148,8 @@ namespace CSharpXMLInterface
             int ret = 0;
             if (m_iTumorCount < m_iHowMany)
             {
-                ret = APIWrapper.XMLPlus_ReadTumor(m_iXMLID, m_iTumorCount);
                 m_iTumorCount++;
+                ret = APIWrapper.XMLPlus_ReadTumor(m_iXMLID, m_iTumorCount);
                 m_sOutput = "";
                 return true;
             }

@@ -114,7 +114,10 @@ int Edit_Initialize(int *index, const char *file_name, char *err_buffer, int err
     Metafile m = { 0 };
     char *sql = NULL, *message = NULL;
     long size;
-    FILE *f = fopen(file_name, "rb");
+    char *path = copy(file_name), *slash;
+    while ((slash = strchr(path, '\\'))) *slash = '/'; /* Windows paths, as the program builds them */
+    FILE *f = fopen(path, "rb");
+    free(path);
     clear_errors();
     *index = -1;
     if (!f) {
