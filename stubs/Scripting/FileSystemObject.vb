@@ -22,12 +22,9 @@ Namespace Scripting
         End Sub
 
         ''' <summary>
-        ''' Opens the file for reading (IOMode 1) or writing anew (IOMode 2); Create makes a missing file.
+        ''' Opens the file for reading (IOMode 1) or writing anew (IOMode 2), making it when it is missing.
         ''' </summary>
-        Public Function OpenTextFile(ByVal FileName As String, Optional ByVal IOMode As Integer = 1, Optional ByVal Create As Boolean = False) As TextStream
-            If Not Create AndAlso Not File.Exists(FileName) Then
-                Throw New FileNotFoundException("File not found", FileName)
-            End If
+        Public Function OpenTextFile(ByVal FileName As String, ByVal IOMode As Integer, ByVal Create As Boolean) As TextStream
             If IOMode = 2 Then
                 Return New TextStream(New StreamWriter(FileName, False))
             End If
