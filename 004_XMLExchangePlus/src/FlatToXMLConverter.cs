@@ -65,6 +65,7 @@ namespace XMLExchangePlus
             }
             catch (Exception ex)
             {
+                xmlWriter?.Close();
                 throw new Exception("Exception thrown from FlatToXmlConverter.StartDocument: " + ex.Message);
             }
         }

@@ -28,6 +28,8 @@ namespace XMLExchangePlus
             }
             catch (Exception ex)
             {
+                reader?.Dispose();
+                stream?.Dispose();
                 throw new Exception("Exception thrown in constructor - XmlToFlatConverter.XmlToFlatConverter: " + ex.Message);
             }
         }
@@ -173,7 +175,7 @@ namespace XMLExchangePlus
         public void ProcessPatientNode()
         {
             PatientDataElements = new List<NAACCRItem>();
-            while (reader.Read() && (reader.Name != "Tumor"))
+            while (reader.Read() && (reader.Name != "Tumor" && reader.Name != "Patient"))
             {
                 var x = reader.NodeType;
                 if (x == System.Xml.XmlNodeType.Element)

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Xml.Linq;
@@ -113,6 +114,27 @@ namespace XMLExchangePlus.Tests
                 Assert.Equal(new[] { "vitalStatus" }, converter.GetConversionLog());
             }
             Assert.Equal(File.ReadAllLines("data/sample-flat.txt"), records);
+        }
+
+        [Fact]
+        public void APatientWithoutTumorsIsReadAloneAndGivesNoRecord()
+        {
+            using (XmlToFlatConverter converter = Reader(Load(), "<Patient><Item naaccrId='sex'>1</Item></Patient>"
+                + "<Patient><Item naaccrId='patientIdNumber'>00000002</Item><Tumor><Item naaccrId='primarySite'>C619</Item></Tumor></Patient>"))
+            {
+                int patients = 0;
+                List<string> records = new List<string>();
+                while (converter.NextPatient())
+                {
+                    patients++;
+                    while (converter.NextTumor())
+                    {
+                        records.Add(converter.Convert(87));
+                    }
+                }
+                Assert.Equal(2, patients);
+                Assert.Equal(new[] { "A" + new string(' ', 15) + "180" + new string(' ', 10) + "0000001234  00000002" + new string(' ', 30) + "C619    " }, records);
+            }
         }
 
         [Theory]
