@@ -194,6 +194,7 @@ namespace TaldaDor.Edits
 
         public List<string> GetTableNames()
         {
+            tables = new List<string>();
             APIWrapper.CallbackGetTableNames cb = new APIWrapper.CallbackGetTableNames(this.TableNameHandler);
             IntPtr ptr = IntPtr.Zero;
             ptr = Marshal.GetFunctionPointerForDelegate(cb);
@@ -375,18 +376,20 @@ namespace TaldaDor.Edits
         
         public void SetEditOptions(string EditsetTag, string EditTag, int Suppress, int SkipEmpty, int SkipFailed, int NoSkipsOverride = 0)
         {
-            int success = APIWrapper.Edit_SetEditOptions(MetafileIndex, EditsetTag, EditTag, Suppress, SkipEmpty, SkipFailed, 0);
+            int success = APIWrapper.Edit_SetEditOptions(MetafileIndex, EditsetTag, EditTag, Suppress, SkipEmpty, SkipFailed, NoSkipsOverride);
 
             if (success != 0)
             {
                 int count = 0;
                 APIWrapper.Edit_GetEngineErrorsCount(MetafileIndex, ref count);
                 StringBuilder msg = new StringBuilder(new string(' ', 1000));
+                List<string> errors = new List<string>();
                 for (int i = 1; i <= count; i++)
                 {
                     APIWrapper.Edit_GetEngineErrorByIndex(MetafileIndex, i, msg, 1000);
+                    errors.Add(msg.ToString());
                 }
-                throw new Exception(msg.ToString());
+                throw new Exception(string.Join(Environment.NewLine, errors));
             }
         }
 
@@ -413,7 +416,8 @@ namespace TaldaDor.Edits
             ptr2Object = GCHandle.ToIntPtr(ObjPointer);
 
 
-            int success = APIWrapper.Edit_RunEdits(MetafileIndex, EditsetTag, LayoutTag, DataRecord, 0, ref NumEdits, ptr2Object, ptr);
+            int success = APIWrapper.Edit_RunEdits(MetafileIndex, EditsetTag, LayoutTag, DataRecord, editoptions, ref NumEdits, ptr2Object, ptr);
+            ObjPointer.Free();
             if (success != 0)
             {
                 throw new Exception(Common.GetEngineErrors(MetafileIndex));
@@ -471,6 +475,7 @@ namespace TaldaDor.Edits
             APIWrapper.CallbackDebugVarsFunction DebugVarsFunction = new APIWrapper.CallbackDebugVarsFunction(MyDebugVariables);
             APIWrapper.CallbackDebugFieldsFunction DebugFieldsFunction = new APIWrapper.CallbackDebugFieldsFunction(MyDebugFields);
             APIWrapper.CallbackRunEdits cb = new APIWrapper.CallbackRunEdits(this.MyEditResults);
+            ObjPointer.Free();
             ObjPointer = GCHandle.Alloc(this);
             ptr2Object = GCHandle.ToIntPtr(ObjPointer);
 
@@ -505,10 +510,11 @@ namespace TaldaDor.Edits
 
             int succ = 0;
             succ = APIWrapper.Edit_UpdateRecordByTag(MetafileIndex, layout_tag, data);
-            succ = APIWrapper.Edit_DebugEdit(MetafileIndex, edittag, layout_tag, data, ptr2Object, ptr2DebugFunction,ptr2DebugVarsFunction, ptr2DebugFieldsFunction, ptr2EditResults);
+            succ |= APIWrapper.Edit_DebugEdit(MetafileIndex, edittag, layout_tag, data, ptr2Object, ptr2DebugFunction,ptr2DebugVarsFunction, ptr2DebugFieldsFunction, ptr2EditResults);
+            ObjPointer.Free();
 
             int ecount = 0;
-            succ = APIWrapper.Edit_GetEngineErrorsCount(MetafileIndex, ref ecount);
+            APIWrapper.Edit_GetEngineErrorsCount(MetafileIndex, ref ecount);
             string errs = "";
 
             if (succ != 0)

@@ -74,6 +74,7 @@ namespace TaldaDor.Edits.Tests
             Assert.Equal(new[] { "20:Patient ID Number", "240:Date of Birth", "390:Date of Diagnosis" }, fields.Rows.Cast<DataRow>().Select(x => x[0] + ":" + x[1]));
             Assert.Empty(engine.GetCursorData("select EditTag from EE_Edits where EditTag = 'none'").Rows);
 
+            engine.GetTableNames();
             Assert.Equal(new[] { "EE_Fields", "EE_Layouts", "EE_LayoutFieldsPivot", "EE_Edits", "EE_EditSets", "EE_EditFieldsPivot", "EE_EditSetEditsPivot" }, engine.GetTableNames());
 
             List<TableColumn> columns = engine.GetTableStructure("EE_Edits");
@@ -125,6 +126,8 @@ namespace TaldaDor.Edits.Tests
             Assert.Equal(new[] { "Primary Site (SAMPLE)" }, Names(errors));
             Assert.Equal("Primary Site must not be blank", errors[0].Message);
             Assert.Empty(engine.RunSingleFieldEdit("ES001", "SAMPLE18", Blanks, "Date of Birth"));
+            Exception ex = Assert.Throws<Exception>(() => engine.RunSingleFieldEdit("ES001", "NONE", Blanks, "Primary Site"));
+            Assert.Equal("Error running RunSingleFieldEdit: No layout NONE in the metafile", ex.Message);
         }
 
         [Fact]
