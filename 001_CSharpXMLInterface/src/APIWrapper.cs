@@ -11,7 +11,7 @@ namespace CSharpXMLInterface
         const string Engine = "XMLPlus";
 
         [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
-        public delegate void CallbackTableStructure(IntPtr owner, int patient_ordinal, int tumor_ordinal, string naaccrID, int naaccrNum, string value);
+        public delegate void CallbackGetData(IntPtr owner, int patient_ordinal, int tumor_ordinal, string naaccrID, int naaccrNum, string value);
 
         [DllImport(Engine, CallingConvention = CallingConvention.Cdecl)]
         public static extern int XMLPlus_Initialize(ref int xmlID, string sDictionaryFilePath, string sUserDictionaryFilePath);

@@ -24,7 +24,7 @@ namespace CSharpXMLInterface
         private int m_iHowMany = 0;
         private bool m_bCallbackFlag = false;
         private IntPtr m_Callback = IntPtr.Zero;
-        private APIWrapper.CallbackTableStructure m_MyGetData;
+        private APIWrapper.CallbackGetData m_MyGetData;
         private bool bWriteNAACCRHeader = false;
         #endregion
 
@@ -39,9 +39,8 @@ namespace CSharpXMLInterface
             m_iXMLID = 0;
             ret = APIWrapper.XMLPlus_Initialize(ref m_iXMLID, sDictionaryFilePath, null);
             IntPtr USERDATA = IntPtr.Zero;
-            m_Callback = IntPtr.Zero;
-            m_MyGetData = new APIWrapper.CallbackTableStructure(GetData);
-            m_Callback = (IntPtr)Marshal.GetFunctionPointerForDelegate(m_MyGetData);
+            m_MyGetData = new APIWrapper.CallbackGetData(GetData);
+            m_Callback = Marshal.GetFunctionPointerForDelegate(m_MyGetData);
             IntPtr ptr = IntPtr.Zero;
             ret = APIWrapper.XMLPlus_OpenXmlDataFile(m_iXMLID, sDataFilePath, USERDATA, m_Callback, ptr);
         }
@@ -78,7 +77,7 @@ namespace CSharpXMLInterface
                 foreach (KeyValuePair<string, LayOutDef> oKVP in m_dicNAACCRFromXML_NAACCRDef)
                 {
                     string sNAACCRID = oKVP.Key;
-                    LayOutDef loDef = m_dicNAACCRFromXML_NAACCRDef[sNAACCRID];
+                    LayOutDef loDef = oKVP.Value;
                     string sNAACCRValue = sNAACCRString.Substring(loDef.iStartPos - 1, loDef.iLength);
                     ret1 = APIWrapper.XMLPlus_WriteKeyValuePair(m_iXMLID, sNAACCRID, sNAACCRValue, 1);
                     if (ret1 != (int)ALL_ERRORCODES.SUCCESS)
@@ -92,7 +91,7 @@ namespace CSharpXMLInterface
             foreach (KeyValuePair<string, LayOutDef> oKVP in m_dicNAACCRFromXML_Patient)
             {
                 string sNAACCRID = oKVP.Key;
-                LayOutDef loDef = m_dicNAACCRFromXML_Patient[sNAACCRID];
+                LayOutDef loDef = oKVP.Value;
                 string sNAACCRValue = sNAACCRString.Substring(loDef.iStartPos - 1, loDef.iLength);
                 ret1 = APIWrapper.XMLPlus_WriteKeyValuePair(m_iXMLID, sNAACCRID, sNAACCRValue, 1);
                 if (ret1 != (int)ALL_ERRORCODES.SUCCESS)
@@ -104,7 +103,7 @@ namespace CSharpXMLInterface
             foreach (KeyValuePair<string, LayOutDef> oKVP in m_dicNAACCRFromXML_Tumor)
             {
                 string sNAACCRID = oKVP.Key;
-                LayOutDef loDef = m_dicNAACCRFromXML_Tumor[sNAACCRID];
+                LayOutDef loDef = oKVP.Value;
                 string sNAACCRValue = sNAACCRString.Substring(loDef.iStartPos - 1, loDef.iLength);
                 ret1 = APIWrapper.XMLPlus_WriteKeyValuePair(m_iXMLID, sNAACCRID, sNAACCRValue, 1);
                 if (ret1 != (int)ALL_ERRORCODES.SUCCESS)
@@ -126,7 +125,7 @@ namespace CSharpXMLInterface
             foreach (KeyValuePair<int, LayOutDef> oKVP in m_dicNAACCRFromEdits)
             {
                 int naaccrNum = oKVP.Key;
-                LayOutDef loDef = m_dicNAACCRFromEdits[naaccrNum];
+                LayOutDef loDef = oKVP.Value;
                 if (j != loDef.iStartPos)
                 {
                     m_sOutput += "".PadRight(loDef.iStartPos - j);
@@ -184,10 +183,10 @@ namespace CSharpXMLInterface
             for (int i = 0; i < xmlNodeList.Count; i++)
             {
                 XmlNode xmlNodeItemDef = xmlNodeList[i];
-                string sNAACCRID = Convert.ToString(xmlNodeItemDef.Attributes["naaccrId"].Value);
+                string sNAACCRID = xmlNodeItemDef.Attributes["naaccrId"].Value;
                 int iLength = Convert.ToInt32(xmlNodeItemDef.Attributes["length"].Value);
                 int iStartColumn = Convert.ToInt32(xmlNodeItemDef.Attributes["startColumn"].Value);
-                string sParentResult = Convert.ToString(xmlNodeItemDef.Attributes["parentXmlElement"].Value);
+                string sParentResult = xmlNodeItemDef.Attributes["parentXmlElement"].Value;
                 LayOutDef loDef = new LayOutDef();
                 loDef.iLength = iLength;
                 loDef.iStartPos = iStartColumn;
