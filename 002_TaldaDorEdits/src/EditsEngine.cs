@@ -32,8 +32,7 @@ namespace TaldaDor.Edits
         public int Initialize(string FileName, ref int Version,StringBuilder ErrBuffer)
         {
 
-            int success = 0;
-            success = APIWrapper.Edit_Initialize(ref MetafileIndex, FileName, ErrBuffer, 500, ref Version);
+            int success = APIWrapper.Edit_Initialize(ref MetafileIndex, FileName, ErrBuffer, 500, ref Version);
             if (MetafileIndex == -1)
                 if (ErrBuffer.ToString() != "")
                     throw new Exception(ErrBuffer.ToString());
@@ -41,7 +40,7 @@ namespace TaldaDor.Edits
             if (success != 0)
             {
                 string errstr = Common.GetEngineErrors(MetafileIndex);
-                throw new Exception(errstr.ToString());
+                throw new Exception(errstr);
             }
             return success;
 
@@ -51,14 +50,13 @@ namespace TaldaDor.Edits
         {
 
             int version = 0;
-            int success = 0;
             StringBuilder sberr = new StringBuilder(new string(' ', 1000));
-            success = APIWrapper.Edit_Initialize(ref MetafileIndex, FileName, sberr, 500, ref version);
+            int success = APIWrapper.Edit_Initialize(ref MetafileIndex, FileName, sberr, 500, ref version);
 
             if (success != 0)
             {
                 string errstr = Common.GetEngineErrors(MetafileIndex);
-                throw new Exception(errstr.ToString());
+                throw new Exception(errstr);
             }
 
         }
@@ -183,9 +181,8 @@ namespace TaldaDor.Edits
         {
             structure.Name = TableName;
             APIWrapper.CallbackTableStructure cb = new APIWrapper.CallbackTableStructure(this.TableStructureHandler);
-            IntPtr ptr = IntPtr.Zero;
             columns = new List<TableColumn>();
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
             APIWrapper.Edit_GetTableStructure(MetafileIndex, TableName, System.IntPtr.Zero, ptr);
             GC.KeepAlive(cb);
             return structure.Columns = columns;
@@ -196,8 +193,7 @@ namespace TaldaDor.Edits
         {
             tables = new List<string>();
             APIWrapper.CallbackGetTableNames cb = new APIWrapper.CallbackGetTableNames(this.TableNameHandler);
-            IntPtr ptr = IntPtr.Zero;
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
             APIWrapper.Edit_GetTableNames(MetafileIndex, IntPtr.Zero, ptr);
             GC.KeepAlive(cb);
             return tables;
@@ -208,11 +204,10 @@ namespace TaldaDor.Edits
         public DataTable GetCursorData(string sql)
         {
             APIWrapper.CallbackReadData cb = new APIWrapper.CallbackReadData(this.ReadDataHandler);
-            IntPtr ptr = IntPtr.Zero;
             int SuccessFlag = 0;
             string errstr = "";
 
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
             currenttable = new DataTable();
             currentrow = null;
 
@@ -258,8 +253,7 @@ namespace TaldaDor.Edits
             PKeys = new List<int>();
             currenttable = new DataTable();
             APIWrapper.CallbackPKeys cb = new APIWrapper.CallbackPKeys(this.PKeysHandler);
-            IntPtr ptr = IntPtr.Zero;
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
             APIWrapper.Edit_GetPKeys(MetafileIndex, TableName, "", System.IntPtr.Zero, ptr);
             APIWrapper.CallbackReadData cb2 = new APIWrapper.CallbackReadData(this.ReadDataHandler);
             ptr = Marshal.GetFunctionPointerForDelegate(cb2);
@@ -354,7 +348,7 @@ namespace TaldaDor.Edits
             TableColumn col = new TableColumn();
             col.FieldName = FieldName;
             col.DataType = DataType;
-            col.Nullable = Nullability == "NULLABLE" ? true : false;
+            col.Nullable = Nullability == "NULLABLE";
             col.Default = default_value;
             columns.Add(col);
         }
@@ -408,12 +402,9 @@ namespace TaldaDor.Edits
             int NumEdits = 0;
             //Setup delegates
             APIWrapper.CallbackRunEdits cb = new APIWrapper.CallbackRunEdits(this.RunEditsHandler);
-            IntPtr ptr = IntPtr.Zero;
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
-            GCHandle ObjPointer;
-            IntPtr ptr2Object = IntPtr.Zero;
-            ObjPointer = GCHandle.Alloc(this);
-            ptr2Object = GCHandle.ToIntPtr(ObjPointer);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            GCHandle ObjPointer = GCHandle.Alloc(this);
+            IntPtr ptr2Object = GCHandle.ToIntPtr(ObjPointer);
 
 
             int success = APIWrapper.Edit_RunEdits(MetafileIndex, EditsetTag, LayoutTag, DataRecord, editoptions, ref NumEdits, ptr2Object, ptr);
@@ -431,8 +422,7 @@ namespace TaldaDor.Edits
         void RunEditsHandler(IntPtr ptr2object, string edit_tag, string edit_name, string admin_code, string error_type, string message)
         {
             APIWrapper.CallbackDisplayDataRecord cb = new APIWrapper.CallbackDisplayDataRecord(this.GetDetailsHandler);
-            IntPtr ptr = IntPtr.Zero;
-            ptr = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr = Marshal.GetFunctionPointerForDelegate(cb);
 
             EditError err = new EditError();
             //if the handler is called, there is a new error, so we don't need to check for one
@@ -461,29 +451,19 @@ namespace TaldaDor.Edits
 
         public List<EditError> RunSingleFieldEdit(string editset_tag, string layout_tag, string data, string field_name)
         {
-            IntPtr ptr2DebugFunction = IntPtr.Zero;
-            IntPtr ptr2DebugVarsFunction = IntPtr.Zero;
-            IntPtr ptr2DebugFieldsFunction = IntPtr.Zero;
-            IntPtr ptr2EditResults = IntPtr.Zero;
-
-            GCHandle ObjPointer;
-            IntPtr ptr2Object = IntPtr.Zero;
-            ObjPointer = GCHandle.Alloc(this);
-            ptr2Object = GCHandle.ToIntPtr(ObjPointer);
+            GCHandle ObjPointer = GCHandle.Alloc(this);
+            IntPtr ptr2Object = GCHandle.ToIntPtr(ObjPointer);
 
             APIWrapper.CallbackDebugFunction DebugFunction = new APIWrapper.CallbackDebugFunction(MyDebugLogic);
             APIWrapper.CallbackDebugVarsFunction DebugVarsFunction = new APIWrapper.CallbackDebugVarsFunction(MyDebugVariables);
             APIWrapper.CallbackDebugFieldsFunction DebugFieldsFunction = new APIWrapper.CallbackDebugFieldsFunction(MyDebugFields);
             APIWrapper.CallbackRunEdits cb = new APIWrapper.CallbackRunEdits(this.MyEditResults);
-            ObjPointer.Free();
-            ObjPointer = GCHandle.Alloc(this);
-            ptr2Object = GCHandle.ToIntPtr(ObjPointer);
 
 
-            ptr2DebugFunction = Marshal.GetFunctionPointerForDelegate(DebugFunction);
-            ptr2DebugVarsFunction = Marshal.GetFunctionPointerForDelegate(DebugVarsFunction);
-            ptr2DebugFieldsFunction = Marshal.GetFunctionPointerForDelegate(DebugFieldsFunction);
-            ptr2EditResults = Marshal.GetFunctionPointerForDelegate(cb);
+            IntPtr ptr2DebugFunction = Marshal.GetFunctionPointerForDelegate(DebugFunction);
+            IntPtr ptr2DebugVarsFunction = Marshal.GetFunctionPointerForDelegate(DebugVarsFunction);
+            IntPtr ptr2DebugFieldsFunction = Marshal.GetFunctionPointerForDelegate(DebugFieldsFunction);
+            IntPtr ptr2EditResults = Marshal.GetFunctionPointerForDelegate(cb);
 
             EditErrors = new List<EditError>();
 
@@ -508,8 +488,7 @@ namespace TaldaDor.Edits
                 edittag = fieldTable.Rows[0][0].ToString();
             
 
-            int succ = 0;
-            succ = APIWrapper.Edit_UpdateRecordByTag(MetafileIndex, layout_tag, data);
+            int succ = APIWrapper.Edit_UpdateRecordByTag(MetafileIndex, layout_tag, data);
             succ |= APIWrapper.Edit_DebugEdit(MetafileIndex, edittag, layout_tag, data, ptr2Object, ptr2DebugFunction,ptr2DebugVarsFunction, ptr2DebugFieldsFunction, ptr2EditResults);
             ObjPointer.Free();
 
