@@ -45,13 +45,13 @@ namespace XMLExchangePlus
                 foreach (XmlNode xn in doc.DocumentElement.SelectNodes("def:ItemDefs/def:ItemDef", nsmgr))
                 {
                     NAACCRItem item = new NAACCRItem();
-                    item.ItemNumber = int.Parse(xn.Attributes["naaccrNum"].Value.ToString());
-                    item.LongName = xn.Attributes["naaccrName"].Value.ToString();
-                    item.NaaccrId = xn.Attributes["naaccrId"].Value.ToString();
+                    item.ItemNumber = int.Parse(xn.Attributes["naaccrNum"].Value);
+                    item.LongName = xn.Attributes["naaccrName"].Value;
+                    item.NaaccrId = xn.Attributes["naaccrId"].Value;
 
-                    item.Length = int.Parse(xn.Attributes["length"].Value.ToString());
-                    item.ColumnStart = int.Parse(xn.Attributes["startColumn"].Value.ToString());
-                    item.ParentElement = xn.Attributes["parentXmlElement"].Value.ToString();
+                    item.Length = int.Parse(xn.Attributes["length"].Value);
+                    item.ColumnStart = int.Parse(xn.Attributes["startColumn"].Value);
+                    item.ParentElement = xn.Attributes["parentXmlElement"].Value;
                     if (!_dictionaryItems.ContainsKey(item.NaaccrId))
                     {
                         _dictionaryItems.Add(item.NaaccrId, item);
@@ -68,13 +68,13 @@ namespace XMLExchangePlus
                     foreach (XmlNode xn in doc.DocumentElement.SelectNodes("def:ItemDefs/def:ItemDef", nsmgr))
                     {
                         NAACCRItem item = new NAACCRItem();
-                        item.ItemNumber = int.Parse(xn.Attributes["naaccrNum"].Value.ToString());
-                        item.LongName = xn.Attributes["naaccrName"].Value.ToString();
-                        item.NaaccrId = xn.Attributes["naaccrId"].Value.ToString();
+                        item.ItemNumber = int.Parse(xn.Attributes["naaccrNum"].Value);
+                        item.LongName = xn.Attributes["naaccrName"].Value;
+                        item.NaaccrId = xn.Attributes["naaccrId"].Value;
 
-                        item.Length = int.Parse(xn.Attributes["length"].Value.ToString());
-                        item.ColumnStart = int.Parse(xn.Attributes["startColumn"].Value.ToString());
-                        item.ParentElement = xn.Attributes["parentXmlElement"].Value.ToString();
+                        item.Length = int.Parse(xn.Attributes["length"].Value);
+                        item.ColumnStart = int.Parse(xn.Attributes["startColumn"].Value);
+                        item.ParentElement = xn.Attributes["parentXmlElement"].Value;
 
                         if (!_dictionaryItems.ContainsKey(item.NaaccrId))
                         {

@@ -177,8 +177,7 @@ namespace XMLExchangePlus
             PatientDataElements = new List<NAACCRItem>();
             while (reader.Read() && (reader.Name != "Tumor" && reader.Name != "Patient"))
             {
-                var x = reader.NodeType;
-                if (x == System.Xml.XmlNodeType.Element)
+                if (reader.NodeType == XmlNodeType.Element)
                 {
                     if (reader.Name == "Item")
                     {
@@ -205,8 +204,7 @@ namespace XMLExchangePlus
             TumorDataElements = new List<NAACCRItem>();
             while (reader.Read() && (reader.Name != "Patient" && reader.Name != "Tumor"))
             {
-                var x = reader.NodeType;
-                if (x == System.Xml.XmlNodeType.Element)
+                if (reader.NodeType == XmlNodeType.Element)
                 {
                     if (reader.Name == "Item")
                     {
@@ -280,24 +278,20 @@ namespace XMLExchangePlus
                     }
                 }
                 //fill the document elements
-                foreach (NAACCRItem itemPatient in DocumentDataElements)
+                foreach (NAACCRItem itemDocument in DocumentDataElements)
                 {
-                    ColumnStart = itemPatient.ColumnStart;
-                    FieldLength = itemPatient.Length;
-                    string data = itemPatient.value;
-                    sb.Remove(itemPatient.ColumnStart - 1, itemPatient.Length);
-                    if (data.Length > itemPatient.Length)
+                    string data = itemDocument.value;
+                    sb.Remove(itemDocument.ColumnStart - 1, itemDocument.Length);
+                    if (data.Length > itemDocument.Length)
                     {
-                        data = data.Substring(0, itemPatient.Length);
+                        data = data.Substring(0, itemDocument.Length);
                     }
-                    sb.Insert(itemPatient.ColumnStart - 1, data.PadRight(itemPatient.Length, ' '));
+                    sb.Insert(itemDocument.ColumnStart - 1, data.PadRight(itemDocument.Length, ' '));
                 }
 
                 //fill the patient element
                 foreach (NAACCRItem itemPatient in PatientDataElements)
                 {
-                    ColumnStart = itemPatient.ColumnStart;
-                    FieldLength = itemPatient.Length;
                     string data = itemPatient.value;
                     sb.Remove(itemPatient.ColumnStart - 1, itemPatient.Length);
                     if (data.Length > itemPatient.Length)
@@ -312,8 +306,6 @@ namespace XMLExchangePlus
                 //fill the tumor elements
                 foreach (NAACCRItem itemTumor in TumorDataElements)
                 {
-                    ColumnStart = itemTumor.ColumnStart;
-                    FieldLength = itemTumor.Length;
                     string data = itemTumor.value;
                     sb.Remove(itemTumor.ColumnStart - 1, itemTumor.Length);
                     if (data.Length > itemTumor.Length)
