@@ -154,13 +154,13 @@ namespace CSharpXMLInterface
             }
             else
             {
-                int more = 0;
-                ret = APIWrapper.XMLPlus_ReadNextPatient(m_iXMLID, ref more);
+                int noneLeft = 0;
+                ret = APIWrapper.XMLPlus_ReadNextPatient(m_iXMLID, ref noneLeft);
                 ret = APIWrapper.XMLPlus_GetPatientTumorsCount(m_iXMLID, ref m_iHowMany);
                 m_iTumorCount = 1;
                 ret = APIWrapper.XMLPlus_ReadTumor(m_iXMLID, m_iTumorCount);
                 m_sOutput = "";
-                if(more == 0) return true;
+                if(noneLeft == 0) return true;
                 return false;
             }
         }
