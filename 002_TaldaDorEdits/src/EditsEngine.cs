@@ -374,16 +374,7 @@ namespace TaldaDor.Edits
 
             if (success != 0)
             {
-                int count = 0;
-                APIWrapper.Edit_GetEngineErrorsCount(MetafileIndex, ref count);
-                StringBuilder msg = new StringBuilder(new string(' ', 1000));
-                List<string> errors = new List<string>();
-                for (int i = 1; i <= count; i++)
-                {
-                    APIWrapper.Edit_GetEngineErrorByIndex(MetafileIndex, i, msg, 1000);
-                    errors.Add(msg.ToString());
-                }
-                throw new Exception(string.Join(Environment.NewLine, errors));
+                throw new Exception(Common.GetEngineErrors(MetafileIndex));
             }
         }
 
@@ -492,8 +483,6 @@ namespace TaldaDor.Edits
             succ |= APIWrapper.Edit_DebugEdit(MetafileIndex, edittag, layout_tag, data, ptr2Object, ptr2DebugFunction,ptr2DebugVarsFunction, ptr2DebugFieldsFunction, ptr2EditResults);
             ObjPointer.Free();
 
-            int ecount = 0;
-            APIWrapper.Edit_GetEngineErrorsCount(MetafileIndex, ref ecount);
             string errs = "";
 
             if (succ != 0)
